@@ -18,7 +18,7 @@ Public Class AppAPI
 
     Private Shared API_TIMEOUT As Integer = 6600
     Private WithEvents m_zTimer As Timer
-    Private API_URL As String = "http://api.vendor.example"
+    Private API_URL As String = myAppSettings.getValue("ApiUrl", "http://api.vendor.example")
     Private Sub zTimerTick(sender As Object, e As EventArgs) Handles m_zTimer.Tick
         m_demoTimeout = m_demoTimeout - 1
 
@@ -96,6 +96,7 @@ Public Class AppAPI
 
 
                         Dim requestWriter As New StreamWriter(request.GetRequestStream())
+                        requestWriter.NewLine = vbCrLf
                         requestWriter.WriteLine(postData)
                         requestWriter.Close()
                         Dim bResponse As String = ""

@@ -114,10 +114,9 @@ Module [global]
         End If
 
         ' Make common application checks..
-        Dim key As String = myAppSettings.getValue("Key")
+        Dim key As String = myAppSettings.getValue("key")
 
-        ' Registry value names are case-insensitive, so "Key" here and "key" in setValue/delValue
-        ' name the same value. Nothing means no key has been stored yet.
+        ' The same name "key" that setValue/delValue write. Nothing means no key has been stored yet.
         If key Is Nothing Then
             ' Lets check if a freebie..
             Select Case myAPI.ActiveTrialKey()
