@@ -121,6 +121,7 @@ Public Class AppAPI
                                     progBar.Value = 100
                                 End If
                             Loop Until readRecCount = 0
+                            responseStream.Close()
                             progBar.Value = 100
 
                         Else
@@ -128,6 +129,7 @@ Public Class AppAPI
                             Dim sr As New StreamReader(response.GetResponseStream)
 
                             bResponse = sr.ReadToEnd()
+                            response.Close()
                             boundary = 0
                         End If
                         GetPage = bResponse

@@ -2,7 +2,7 @@
 ' Usage: mono ApiServer.exe <port> <block-list file>. It listens on 127.0.0.1 and answers the form
 ' POSTs of AppAPI.GetPage with "NAME: value" lines. Like every licence server stand-in it refuses
 ' all keys; cmd=lst serves the host names of the block-list file, one name a line.
-Module Program
+Public Module Program
     Function Answer(ByVal command As String, ByVal listFile As String) As String
         Select Case command
             Case "xkey", "key"
@@ -23,6 +23,7 @@ Module Program
         Do
             Dim context As HttpListenerContext = listener.GetContext()
             Dim body As String = New StreamReader(context.Request.InputStream).ReadToEnd()
+            Console.WriteLine(body.Trim())
             Dim command As String = body.Split("&"c).Select(Function(p) p.Trim()).Where(Function(p) p.StartsWith("cmd=")).Select(Function(p) p.Substring(4)).FirstOrDefault()
             Dim reply As Byte() = Text.Encoding.ASCII.GetBytes(Answer(command, args(1)))
             context.Response.ContentLength64 = reply.Length
