@@ -43,13 +43,13 @@ Public Class frmMain
         Else
             Dim hostFile As New sysHostFile
             Try
-                ' Only names not yet in the block are written, so updating again adds no duplicates.
+                ' Only names not yet in the block are written, so updating again adds no duplicates and no blank line.
                 Dim blocked As String() = hostFile.readHosts()
                 Dim newHosts As New ArrayList
                 For Each hostName As String In list
                     If (blocked Is Nothing OrElse Array.IndexOf(blocked, hostName) < 0) AndAlso Not newHosts.Contains(hostName) Then newHosts.Add(hostName)
                 Next
-                If hostFile.writeHosts(newHosts.ToArray(GetType(String)), prgBar) Then
+                If newHosts.Count = 0 OrElse hostFile.writeHosts(newHosts.ToArray(GetType(String)), prgBar) Then
                     lblStatus.Text = newHosts.Count & " host names added to the block list."
                 Else
                     MsgBox("The hosts file could not be written. Please make sure you may change it and try again.", MsgBoxStyle.Critical, "Error - Sir AdGuard")

@@ -29,10 +29,11 @@ Public Class MainWindowTests
         Dim hosts As String = SetHosts("127.0.0.1 localhost" & vbCrLf)
         Assert.Empty(Update())
         Assert.Equal("3 host names added to the block list.", form.lblStatus.Text)
+        Assert.Equal({"ads.example.com", "tracker.example.net", "banner.example.org"}, New sysHostFile().readHosts())
+        Dim once As String = File.ReadAllText(hosts)
         Assert.Empty(Update())
         Assert.Equal("0 host names added to the block list.", form.lblStatus.Text)
-        Assert.Equal({"ads.example.com", "tracker.example.net", "banner.example.org"}, New sysHostFile().readHosts())
-        Assert.Single(File.ReadAllText(hosts).Split({"ads.example.com"}, StringSplitOptions.None).Skip(1))
+        Assert.Equal(once, File.ReadAllText(hosts))
     End Sub
 
     <Fact>
