@@ -7,7 +7,7 @@ Imports Microsoft.Win32
 
 ''' <summary>
 ''' Shared set-up: the API stand-in on a free port in this process (its request log in ServerLog),
-''' the program's ApiUrl pointed at it, the Run key, and a scratch WINDIR.
+''' the program's ApiUrl pointed at it and the Run key, in a scratch WINDIR and registry.
 ''' </summary>
 Module Harness
     Public Windir As String
@@ -18,13 +18,15 @@ Module Harness
         If started Then Return
         started = True
         Windir = ScratchDir()
+        ' Mono keeps HKCU under ~/.mono/registry, and the path it read from HOME at start: the
+        ' tests get a registry of their own.
+        GetType(Registry).Assembly.GetType("Microsoft.Win32.KeyHandler").GetField("user_store", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, Path.Combine(Windir, "registry"))
         Environment.SetEnvironmentVariable("WINDIR", Windir)
         Dim listFile As String = Path.Combine(Windir, "blocklist.txt")
         File.WriteAllLines(listFile, {"ads.example.com", "tracker.example.net", "banner.example.org"})
         Dim port As Integer = FreePort()
         Registry.SetValue("HKEY_CURRENT_USER\Software\CookieCrumble", "ApiUrl", "http://127.0.0.1:" & port & "/")
         Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run").Close()
-        Registry.CurrentUser.CreateSubKey("Software\CookieCrumble").DeleteValue("key", False)
         Console.SetOut(TextWriter.Synchronized(ServerLog))
         Dim server As New Thread(Sub() ApiServer.Program.Main({port.ToString(), listFile})) With {.IsBackground = True}
         server.Start()
