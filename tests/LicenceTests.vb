@@ -55,6 +55,17 @@ Public Class LicenceTests
     End Sub
 
     <Fact>
+    Sub ContinueTrialSwitchesToTheMainWindow()
+        appState = ApplicationState.SHOW_TIME
+        Dim f As loader = ShowAsMain(New loader)
+        f.cmdTrial.PerformClick()
+        Pump()
+        Assert.IsType(Of frmMain)(AppContext.MainForm)
+        Assert.True(AppContext.MainForm.Visible)
+        Assert.False(f.Visible)
+    End Sub
+
+    <Fact>
     Sub UnlockOnTheLoaderOpensTheKeyForm()
         appState = ApplicationState.MUST_REG
         Dim f As loader = ShowAsMain(New loader)
