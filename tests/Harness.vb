@@ -78,6 +78,16 @@ Module Harness
         Return f.Text
     End Function
 
+    ''' <summary>Runs act while the file may not change: root passes file modes by, so it is made immutable.</summary>
+    Sub WhileImmutable(ByVal path As String, ByVal act As Action)
+        Process.Start("chattr", "+i """ & path & """").WaitForExit()
+        Try
+            act()
+        Finally
+            Process.Start("chattr", "-i """ & path & """").WaitForExit()
+        End Try
+    End Sub
+
     Sub Pump()
         For i As Integer = 1 To 10
             Application.DoEvents()

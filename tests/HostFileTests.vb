@@ -63,13 +63,7 @@ Public Class HostFileTests
         Dim hosts As String = SetHosts("127.0.0.1 localhost")
         Dim f As New sysHostFile()
         f.readHosts()
-        ' Root passes file modes by, so the file is made immutable.
-        Process.Start("chattr", "+i """ & hosts & """").WaitForExit()
-        Try
-            Assert.False(f.writeHosts({"a.example.com"}, Bar()))
-        Finally
-            Process.Start("chattr", "-i """ & hosts & """").WaitForExit()
-        End Try
+        WhileImmutable(hosts, Sub() Assert.False(f.writeHosts({"a.example.com"}, Bar())))
         Assert.Equal("127.0.0.1 localhost", File.ReadAllText(hosts))
     End Sub
 

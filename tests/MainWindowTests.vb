@@ -41,12 +41,7 @@ Public Class MainWindowTests
         File.Delete(SetHosts(""))
         Assert.Equal({"Error - Sir AdGuard"}, Update())
         Dim hosts As String = SetHosts("127.0.0.1 localhost")
-        Process.Start("chattr", "+i """ & hosts & """").WaitForExit()
-        Try
-            Assert.Equal({"Error - Sir AdGuard"}, Update())
-        Finally
-            Process.Start("chattr", "-i """ & hosts & """").WaitForExit()
-        End Try
+        WhileImmutable(hosts, Sub() Assert.Equal({"Error - Sir AdGuard"}, Update()))
     End Sub
 
     <Fact>
