@@ -48,12 +48,6 @@ Public Class KeyFormTests
         Assert.Equal("A1", form.Part1.Text)
     End Sub
 
-    <Fact(Skip:="Mono's SendKeys queues the upper-case key but never delivers it (seen: typing 'a' leaves the box empty)")>
-    Sub ALowerCaseKeyIsSentAgainInUpperCase()
-        Type(form.Part1, "a")
-        Assert.Equal("A", form.Part1.Text)
-    End Sub
-
     <Fact>
     Sub AFullBoxMovesOnToTheNextEmptyOne()
         Type(form.Part1, "ABCD")
