@@ -103,10 +103,11 @@ Public Class AppAPI
                         If (progBar IsNot Nothing) Then
 
                             Dim readRecCount As Integer = 0
-                            Dim totalBytes As Integer = request.ContentLength
+                            Dim response As WebResponse = request.GetResponse()
+                            Dim totalBytes As Integer = response.ContentLength
                             Dim readBlocSize As Integer = 500
                             Dim buffer(readBlocSize - 1) As Byte
-                            Dim responseStream As Stream = request.GetResponse().GetResponseStream()
+                            Dim responseStream As Stream = response.GetResponseStream()
 
                             Dim progIndex As Single = 0
                             Do
@@ -114,14 +115,14 @@ Public Class AppAPI
 
                                 bResponse = bResponse + System.Text.Encoding.Default.GetString(buffer, 0, readRecCount)
 
-                                If (bResponse.Length / totalBytes) < 100 Then
-                                    progBar.Value = Int(bResponse.Length / totalBytes)
+                                If (bResponse.Length * 100 / totalBytes) < 100 Then
+                                    progBar.Value = Int(bResponse.Length * 100 / totalBytes)
                                     System.Threading.Thread.Sleep(120)
                                 Else
                                     progBar.Value = 100
                                 End If
                             Loop Until readRecCount = 0
-                            responseStream.Close()
+                            response.Close()
                             progBar.Value = 100
 
                         Else

@@ -13,7 +13,7 @@ Public Class RegistrationKeyForm
         ' Double buffering with user painting keeps the drawn background and button from
         ' flickering.
         Me.SetStyle(ControlStyles.DoubleBuffer, True)
-        Me.SetStyle(ControlStyles.AllPaintingInWmPaint, False)
+        Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         Me.SetStyle(ControlStyles.ResizeRedraw, True)
         Me.SetStyle(ControlStyles.UserPaint, True)
 

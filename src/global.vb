@@ -270,6 +270,7 @@ Module [global]
         'Fill the background
         g.FillRectangle(brush, New RectangleF(0, 0, width, height))
 
+        brush.Dispose()
         g.Dispose()
 
         ' Returns you the bitmap...
@@ -297,12 +298,17 @@ Module [global]
 
         'Fill the background
         g.FillRectangle(brush, New RectangleF(0, 0, width, 24))
+        brush.Dispose()
 
         'Draw a bottom border
-        g.DrawLine(New Pen(Drawing.ColorTranslator.FromHtml("#6d6d6d")), 0, 22, width, 22)
+        Using pen As New Pen(Drawing.ColorTranslator.FromHtml("#6d6d6d"))
+            g.DrawLine(pen, 0, 22, width, 22)
+        End Using
         ' Rows 22 and 23 are the last two pixel rows of the 24-high caption. The cap image is
         ' drawn afterwards, over the gradient.
-        g.DrawLine(New Pen(Drawing.ColorTranslator.FromHtml("#c9c9c9")), 0, 23, width, 23)
+        Using pen As New Pen(Drawing.ColorTranslator.FromHtml("#c9c9c9"))
+            g.DrawLine(pen, 0, 23, width, 23)
+        End Using
 
         g.DrawImage(Resources.GetImage("cap"), New Point(0, 0))
 
@@ -478,6 +484,12 @@ Module [global]
                 ' Pushed text is shifted one pixel right and down so the button looks pressed.
                 e.Graphics.DrawString(b.Text, b.Font, New SolidBrush(b.ForeColor), New RectangleF(rctF.X + 1, rctF.Y + 1, rctF.Width, rctF.Height), sf)
         End Select
+        For Each br As SolidBrush In radBrush
+            br.Dispose()
+        Next
+        border.Dispose()
+        If hotline IsNot Nothing Then hotline.Dispose()
+        innerPath.Dispose()
         pth.Dispose()
         sf.Dispose()
     End Sub
@@ -622,6 +634,7 @@ Public Class AppSettings
                 Return False
             End If
             Dim valueNames As String() = runKey.GetValueNames()
+            runKey.Close()
             ' Only the value name is checked, not whether its path matches this executable.
             Return Array.IndexOf(valueNames, KEY_NAME) >= 0
         Catch ex As IOException

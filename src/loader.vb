@@ -9,7 +9,7 @@ Public Class loader
         ' Double buffering with user paint keeps the background and guard image from flickering
         ' while drawn.
         Me.SetStyle(ControlStyles.DoubleBuffer, True)
-        Me.SetStyle(ControlStyles.AllPaintingInWmPaint, False)
+        Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         Me.SetStyle(ControlStyles.ResizeRedraw, True)
         Me.SetStyle(ControlStyles.UserPaint, True)
 
