@@ -103,10 +103,9 @@ Module [global]
             Dim flags As Integer
 
             flags = flags Or BSF_IGNORECURRENTTASK
-            ' WM_CLOSE is &H10, the same bit as BSF_POSTMESSAGE, so this call sets the post flag
-            ' and the broadcast is posted rather than sent. BSF_IGNORECURRENTTASK keeps this
-            ' process from receiving its own message.
-            flags = flags Or WM_CLOSE
+            ' The broadcast is posted rather than sent. BSF_IGNORECURRENTTASK keeps this process
+            ' from receiving its own message.
+            flags = flags Or BSF_POSTMESSAGE
 
             ret = BroadcastSystemMessage(flags, recipients, MessageId, 0, 0)
 
@@ -339,24 +338,23 @@ Module [global]
         localmouse = b.Parent.PointToClient(Control.MousePosition)
 
         rect = b.Bounds
-        Dim svg As Boolean = rect.Contains(localmouse)
-        Dim right As Boolean = True
+        Dim isMouseOver As Boolean = rect.Contains(localmouse)
 
         ' Isdown needs the cursor over the button as well as the left button held, so a press that
         ' started here and moved off counts as not down.
-        Isdown = Not ((Control.MouseButtons And MouseButtons.Left) = 0) And svg
+        Isdown = Not ((Control.MouseButtons And MouseButtons.Left) = 0) And isMouseOver
 
         'Choose state
         If Not b.Enabled Then
             state = BtnState.Disabled
         ElseIf Not Isdown Then
-            If svg = right Then
+            If isMouseOver Then
                 state = BtnState.Hot
             Else
                 state = BtnState.Normal
             End If
         Else
-            If svg = right Then
+            If isMouseOver Then
                 state = BtnState.Pushed
             Else
                 state = BtnState.Hot
@@ -422,7 +420,7 @@ Module [global]
             End If
         Next i
 
-        Dim Radexp As Integer
+        Dim brushIndex As Integer
         bounds = pth.GetBounds()
         ' Only rows from the top down to about half the height are visited. Each strip starts at
         ' row i and is i + 1 high, so later, darker strips paint over the lower part of earlier
@@ -431,13 +429,11 @@ Module [global]
 
             ' This maps a row to a brush index. For example, with a height of 20, row 10 gives
             ' 31.5, which rounds to 32.
-            Radexp = i * 63 / bounds.Height ' ratio as per resolution
+            brushIndex = i * 63 / bounds.Height ' ratio as per resolution
             Dim curSquare As RectangleF = New RectangleF(bounds.Left + 1, i, bounds.Width - 2, i + 1)
 
-            Dim result As RectangleF = curSquare
-
             Try
-                e.Graphics.FillRectangle(radBrush(Radexp), result)
+                e.Graphics.FillRectangle(radBrush(brushIndex), curSquare)
 
             Catch : End Try
         Next
