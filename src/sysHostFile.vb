@@ -42,17 +42,17 @@ Public Class sysHostFile
 
         Dim getBlockPattern As New Regex("# BEGIN AdGuard Host Blocking.([^#]*)")
 
-        Dim blockingPattrn As Match = getBlockPattern.Match(m_buff)
+        Dim blockMatch As Match = getBlockPattern.Match(m_buff)
 
-        Dim matchPatter As New Regex("[\d|\.]+ *(.*?)$", RegexOptions.Multiline)
+        Dim entryPattern As New Regex("[\d|\.]+ *(.*?)$", RegexOptions.Multiline)
 
-        If (blockingPattrn.Success) Then
+        If (blockMatch.Success) Then
 
             Dim ret As New ArrayList
-            Dim matchedG As MatchCollection = matchPatter.Matches(blockingPattrn.Groups(1).Value)
-            Dim fnd As Match
-            For Each fnd In matchedG
-                ret.Add(fnd.Groups(1).Value.TrimEnd(Chr(13)))
+            Dim entryMatches As MatchCollection = entryPattern.Matches(blockMatch.Groups(1).Value)
+            Dim entry As Match
+            For Each entry In entryMatches
+                ret.Add(entry.Groups(1).Value.TrimEnd(Chr(13)))
             Next
 
             Return ret.ToArray(GetType(String))
@@ -77,7 +77,7 @@ Public Class sysHostFile
 
         Dim getBlockPattern As New Regex("# BEGIN AdGuard Host Blocking.(.*?)# END AdGuard Host Blocking", RegexOptions.Singleline)
 
-        Dim blockingPattrn As Match = getBlockPattern.Match(m_buff)
+        Dim blockMatch As Match = getBlockPattern.Match(m_buff)
 
         Dim newHosts As String = ""
 
@@ -95,12 +95,12 @@ Public Class sysHostFile
             x = x + 1
 
         Next
-        If (blockingPattrn.Success) Then
+        If (blockMatch.Success) Then
 
-            Dim hostSection As String = blockingPattrn.Groups(1).Value
+            Dim hostSection As String = blockMatch.Groups(1).Value
             hostSection = hostSection & vbCrLf & newHosts
-            m_buff = m_buff.Remove(blockingPattrn.Groups(1).Index, blockingPattrn.Groups(1).Length)
-            m_buff = m_buff.Insert(blockingPattrn.Groups(1).Index, hostSection)
+            m_buff = m_buff.Remove(blockMatch.Groups(1).Index, blockMatch.Groups(1).Length)
+            m_buff = m_buff.Insert(blockMatch.Groups(1).Index, hostSection)
 
 
         Else
@@ -154,10 +154,10 @@ Public Class sysHostFile
 
         Dim getBlockPattern As New Regex("# BEGIN AdGuard Host Blocking.(.*?)# END AdGuard Host Blocking", RegexOptions.Singleline)
 
-        Dim blockingPattrn As Match = getBlockPattern.Match(m_buff)
+        Dim blockMatch As Match = getBlockPattern.Match(m_buff)
 
 
-        m_buff = m_buff.Remove(blockingPattrn.Groups(0).Index, blockingPattrn.Groups(0).Length)
+        m_buff = m_buff.Remove(blockMatch.Groups(0).Index, blockMatch.Groups(0).Length)
 
 
         Try
