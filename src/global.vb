@@ -16,7 +16,6 @@ Module [global]
     Public WithEvents AppContext As New MyAppContext
     Public myAPI As New AppAPI
     Public Resources As New cResources
-    Private Const WM_CLOSE As Integer = &H10
 #End Region
 
 #Region "Thread invoking"
